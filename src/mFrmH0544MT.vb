@@ -1694,7 +1694,7 @@ Partial Public Class mFrmH0544MT
                     mblnFrmChg_Cancel = True
                     ' The operator on the range form is kept so subClose writes it back.
                     glngIni担当者 = .glngIni担当者
-                    Me.Close()
+                    .Close()
 
                 Case 3
                     mblnFrmChg_Cancel = True

@@ -1,0 +1,13 @@
+#!/usr/bin/env bash
+# Starts the local PostgreSQL when it is stopped, and creates the role h0544mt and the database
+# h0544mt from schema.sql when they are missing.
+set -e
+cd "$(dirname "$0")"
+pg_lsclusters -h | grep -q ' online' || pg_ctlcluster 15 main start
+as_pg() { su postgres -c "$1"; }
+as_pg "psql -tAc \"SELECT 1 FROM pg_roles WHERE rolname = 'h0544mt'\"" | grep -q 1 ||
+    as_pg "psql -c \"CREATE ROLE h0544mt LOGIN CREATEDB PASSWORD 'h0544mt'\""
+if ! as_pg "psql -tAc \"SELECT 1 FROM pg_database WHERE datname = 'h0544mt'\"" | grep -q 1; then
+    as_pg "createdb -O h0544mt h0544mt"
+    PGPASSWORD=h0544mt psql -q -h localhost -U h0544mt -d h0544mt -v ON_ERROR_STOP=1 -f schema.sql
+fi
