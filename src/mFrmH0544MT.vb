@@ -659,14 +659,14 @@ Partial Public Class mFrmH0544MT
             Catch ex As Exception
                 'ファイルを閉じる
                 With gobjCommDB
-                    ' A file that cannot be deserialised shows message 90 and closes the form. No
-                    ' screen items are loaded in that case.
+                    ' A file that cannot be deserialised shows message 90 and ends the program, as
+                    ' the other start-up failures do. No screen items are loaded in that case.
                     If .FncGET_MSG(90, 90) = True Then
                         MsgBox(.mstrMsg_1)
                     End If
                 End With
                 objStreamReader.Close()
-                Me.Close()
+                End
                 Exit Sub
             End Try
         Else

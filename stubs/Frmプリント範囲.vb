@@ -95,11 +95,12 @@ Namespace Frmプリント範囲
         End Sub
 
         ''' <summary>
-        ''' Lays out each item shown (flag 1 or 2) at its position: a date item (note flag 2) starts at
+        ''' Takes the title of item 0, and lays out each item shown (flag 1 or 2) at its position: a date item (note flag 2) starts at
         ''' today, the others at their initial values. Then takes the operator and raises ShownGo.
         ''' </summary>
         Protected Overrides Sub OnShown(ByVal e As EventArgs)
             MyBase.OnShown(e)
+            Text = gudt項目Data(0).mstrMemo1.Trim
             For n As Integer = 0 To 4
                 With gudt項目Data(mint項目(n))
                     Dim blnShow As Boolean = .mintFlag = 1 Or .mintFlag = 2

@@ -27,8 +27,10 @@ Namespace Frm特別集計
             StartPosition = FormStartPosition.CenterScreen
         End Sub
 
-        Protected Overrides Sub OnShown(ByVal e As EventArgs)
-            MyBase.OnShown(e)
+        ''' <summary>Gathers each time the dialog is shown, then closes it.</summary>
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Not Visible Then Return
             gdtbOutDataTable = New DataTable
             If gintInType = 544 Then
                 gdtbOutDataTable = gcnnMate.Query(
