@@ -1646,7 +1646,7 @@ Partial Public Class mFrmH0544MT
             T_Date = CDate(.txt日付From.Text)
 
             If gintDate = 0 Then
-                intTime = CInt(Format(Now, "HHmmdd"))
+                intTime = CInt(Format(Now, "HHmmss"))
 
                 If intTime > 120000 Then
                     .txt日付From.Text = Format(T_Date.AddDays(1), "yyyy/MM/dd")    '1日プラス

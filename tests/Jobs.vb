@@ -88,11 +88,11 @@ Public Class Jobs
     End Sub
 
     <Test>
-    Public Sub F3_ClearsTheKeyBarMessage()
+    Public Sub F3_ClickedOnTheKeyBar_ClearsTheKeyBarMessage()
         Start()
-        Dim win As String = WaitTop(Title)
+        WaitTop(Title)
         WaitText("適用対象日付を設定してください。")
-        Press(win, "F3")
+        Click("F3" & vbLf & "中止")
         WaitText("適用対象日付を設定してください。", False)
         Assert.That(Prices(), [Is].EqualTo(Unchanged))
     End Sub

@@ -84,6 +84,11 @@ Public Module Prog
         Next
     End Sub
 
+    ''' <summary>Clicks the window of that name, such as a key of the key bar.</summary>
+    Public Sub Click(name As String)
+        Run("xdotool", "mousemove --window " & Regex.Match(Tree(), "(0x[0-9a-f]+) """ & Regex.Escape(name) & """:").Groups(1).Value & " 10 10 click 1")
+    End Sub
+
     ''' <summary>Replaces the text of the box that has the focus, then presses Enter.</summary>
     Public Sub Enter(win As String, text As String)
         Press(win, "End")
