@@ -62,7 +62,7 @@ Namespace Frmプリント範囲
         Public txt店舗From, txt店舗To, txt年月From, txt年月To, txt日付From, txt日付To, txt部門From, txt部門To, txtレポートFrom As NnsTextBox.NnsTextBox
         Public cbo日付From As New ComboBox With {.Visible = False}
 
-        ''' <summary>The items of gudt項目Data that have boxes here, with their From and To boxes.</summary>
+        ''' <summary>The items of gudt項目Data that have boxes here, with their From and To boxes (レポート has no To box).</summary>
         Private ReadOnly mint項目() As Integer = {C_店舗, C_年月, C_日付, C_部門, C_レポート}
         Private ReadOnly mtxtFrom(4), mtxtTo(4) As NnsTextBox.NnsTextBox
         Private ReadOnly mlbl(4) As Label
@@ -95,8 +95,9 @@ Namespace Frmプリント範囲
         End Sub
 
         ''' <summary>
-        ''' Takes the title of item 0, and lays out each item shown (flag 1 or 2) at its position: a date item (note flag 2) starts at
-        ''' today, the others at their initial values. Then takes the operator and raises ShownGo.
+        ''' Takes the title of item 0, and lays out each item shown (flag 1 or 2) at its position: a date
+        ''' item (note flag 2) starts at today, the others at their initial values. Then takes the
+        ''' operator and raises ShownGo.
         ''' </summary>
         Protected Overrides Sub OnShown(ByVal e As EventArgs)
             MyBase.OnShown(e)
@@ -111,7 +112,7 @@ Namespace Frmプリント範囲
                     mtxtFrom(n).SetBounds(.mintPosX, .mintPosY, intWidth, 20)
                     mtxtTo(n).SetBounds(.mintPosX + intWidth + 30, .mintPosY, intWidth, 20)
                     mtxtFrom(n).Visible = blnShow
-                    mtxtTo(n).Visible = blnShow And .mintToTxtFlag = 1 And n < 4
+                    mtxtTo(n).Visible = blnShow And .mintToTxtFlag = 1 And mint項目(n) <> C_レポート
                     For Each txt As NnsTextBox.NnsTextBox In {mtxtFrom(n), mtxtTo(n)}
                         txt.TabIndex = .mintIndex
                         txt.MaxLength = .mintNnsMaxByte
