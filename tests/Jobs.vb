@@ -38,11 +38,10 @@ Public Class Jobs
     Public Sub StartUp_ShowsTheRangeScreen_AndF1Ends()
         Start()
         Dim win As String = WaitTop(Title)
-        Dim t As String = Tree()
         For Each s As String In {Title, "H0544MT", "店舗番号:", "担当者:", "00001", "F1" & vbLf & "終了", "F3" & vbLf & "中止",
                                  "F12" & vbLf & "実行", "F1 " & vbLf & "担当者", "F5 " & vbLf & "設定", "F8" & vbLf & "ＣＳＶ",
                                  "基準日付*:", "店舗*:", "部門*:"}
-            Assert.That(t, Does.Contain("""" & s & """"))
+            WaitText(s)
         Next
         Press(win, "F1")
         Assert.That(Ended(), [Is].True)
