@@ -36,9 +36,9 @@ Namespace cntFkeyPanel86
         Public Sub mcntFP_Init()
             ReDim mcntFPintF_FUNC(24), mcntFPstrL_NAME(24), mcntFPstrB_NAME(24), mcntFPcolBColor(24), mcntFPcolFColor(24), mcntFPintPbar(1)
             mcntFPstrMsg = ""
-            For n As Integer = 1 To 6
-                cntsubFP_Disp(n)
-            Next
+            cntsubFP_Disp(1)
+            cntsubFP_Disp(5)
+            cntsubFP_Disp(6)
         End Sub
 
         ''' <summary>1 draws the keys, 5 the message, 6 the progress bar.</summary>
