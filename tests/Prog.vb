@@ -67,9 +67,9 @@ Public Module Prog
     End Function
 
     ''' <summary>Waits for a top-level window of that name (a child of the window manager's frame) and returns its id.</summary>
-    Public Function WaitTop(name As String, Optional seconds As Integer = 20) As String
+    Public Function WaitTop(name As String) As String
         Return Poll(Function() Regex.Match(Tree(), "^ {8}(0x[0-9a-f]+) """ & Regex.Escape(name) & """:", RegexOptions.Multiline).Groups(1).Value,
-                    Function(id) id <> "", name, seconds)
+                    Function(id) id <> "", name, 20)
     End Function
 
     Public Sub WaitText(text As String, Optional present As Boolean = True)
