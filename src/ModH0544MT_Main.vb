@@ -129,14 +129,14 @@ Module ModH0544MT_Main
     Public Const C_年月日２ As Integer = 21
     Public Const C_年月日３ As Integer = 22
     Public Const C_年月日４ As Integer = 23
-    Public Const C_年月日５ As Integer = 23
+    Public Const C_年月日５ As Integer = 24
     Public Const C_店舗１ As Integer = 27
-    Public Const C_テンダー As Integer = 23
+    Public Const C_テンダー As Integer = 28
 
     ''' <summary>
     ''' Each item n has a from-key 2n-1 (F) and a to-key 2n (T). For example, C_部門 is 6, so C_部門F is
     ''' 11 and C_部門T is 12. The pattern runs up to C_年月日４ (23 gives 45 and 46), and does not cover
-    ''' C_担当者変更 or C_店舗１.
+    ''' C_担当者変更, C_年月日５, C_店舗１ or C_テンダー.
     ''' </summary>
     Public Const C_店舗F As Integer = 1
     Public Const C_年月F As Integer = 3

@@ -827,7 +827,7 @@ Partial Public Class mFrmH0544MT
         If mXml画面定義.Xml年月日５ = Nothing Then
         Else
             strData = Split(mXml画面定義.Xml年月日５, ",")
-            Call sub各項目定義変換処理(strData, 23)
+            Call sub各項目定義変換処理(strData, 24)
         End If
 
         If mXml画面定義.Xml店舗１ = Nothing Then
@@ -839,7 +839,7 @@ Partial Public Class mFrmH0544MT
         If mXml画面定義.Xmlテンダー = Nothing Then
         Else
             strData = Split(mXml画面定義.Xmlテンダー, ",")
-            Call sub各項目定義変換処理(strData, 23)
+            Call sub各項目定義変換処理(strData, 28)
         End If
 
         strData = Split(mXml画面定義.Xmlチェック1, ",")
