@@ -63,10 +63,10 @@ Public Class FrmHACYU_設定
 
 
     Private Sub FrmH0544MT_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' Keys.F1 is &H70 and Keys.F12 is &H7B, so subtracting &H6F gives slots 1 to 12 (F12: &H7B
-        ' - &H6F = 12). KeyPreview lets the form see these keys before any child control.
-        If CInt(e.KeyCode) >= &H70 And CInt(e.KeyCode) <= &H7B Then
-            CntFP.cntFkey_Down_Chk(CInt(e.KeyCode) - &H6F)
+        ' F1 to F12 give slots 1 to 12. KeyPreview lets the form see these keys before any child
+        ' control.
+        If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
+            CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         End If
 
     End Sub
