@@ -754,120 +754,120 @@ Partial Public Class mFrmH0544MT
         Call sub各項目定義変換処理(strData, 0)
 
         strData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strData, 1)
+        Call sub各項目定義変換処理(strData, C_店舗)
 
         strData = Split(mXml画面定義.Xml年月, ",")
-        Call sub各項目定義変換処理(strData, 2)
+        Call sub各項目定義変換処理(strData, C_年月)
 
         strData = Split(mXml画面定義.Xml日付, ",")
-        Call sub各項目定義変換処理(strData, 3)
+        Call sub各項目定義変換処理(strData, C_日付)
 
         strData = Split(mXml画面定義.Xml大分類, ",")
-        Call sub各項目定義変換処理(strData, 4)
+        Call sub各項目定義変換処理(strData, C_大分)
 
         strData = Split(mXml画面定義.Xml分類, ",")
-        Call sub各項目定義変換処理(strData, 5)
+        Call sub各項目定義変換処理(strData, C_分類)
 
         strData = Split(mXml画面定義.Xml部門, ",")
-        Call sub各項目定義変換処理(strData, 6)
+        Call sub各項目定義変換処理(strData, C_部門)
 
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(strData, 7)
+        Call sub各項目定義変換処理(strData, C_仕入先)
 
         strData = Split(mXml画面定義.Xmlメーカー, ",")
-        Call sub各項目定義変換処理(strData, 8)
+        Call sub各項目定義変換処理(strData, C_メーカー)
 
         strData = Split(mXml画面定義.Xml商品, ",")
-        Call sub各項目定義変換処理(strData, 9)
+        Call sub各項目定義変換処理(strData, C_商品)
 
         strData = Split(mXml画面定義.Xml得意先, ",")
-        Call sub各項目定義変換処理(strData, 10)
+        Call sub各項目定義変換処理(strData, C_得意先)
 
         strData = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(strData, 11)
+        Call sub各項目定義変換処理(strData, C_担当者)
 
         strData = Split(mXml画面定義.Xmlクラス, ",")
-        Call sub各項目定義変換処理(strData, 12)
+        Call sub各項目定義変換処理(strData, C_クラス)
 
         strData = Split(mXml画面定義.Xml委託, ",")
-        Call sub各項目定義変換処理(strData, 13)
+        Call sub各項目定義変換処理(strData, C_委託)
 
         strData = Split(mXml画面定義.Xmlレポート, ",")
-        Call sub各項目定義変換処理(strData, 14)
+        Call sub各項目定義変換処理(strData, C_レポート)
 
         strData = Split(mXml画面定義.Xmlレジ, ",")
-        Call sub各項目定義変換処理(strData, 15)
+        Call sub各項目定義変換処理(strData, C_レジ)
 
         strData = Split(mXml画面定義.Xml品番, ",")
-        Call sub各項目定義変換処理(strData, 16)
+        Call sub各項目定義変換処理(strData, C_品番)
 
         strData = Split(mXml画面定義.Xmlカラー, ",")
-        Call sub各項目定義変換処理(strData, 17)
+        Call sub各項目定義変換処理(strData, C_カラー)
 
         strData = Split(mXml画面定義.Xmlサイズ, ",")
-        Call sub各項目定義変換処理(strData, 18)
+        Call sub各項目定義変換処理(strData, C_サイズ)
 
         strData = Split(mXml画面定義.Xml季節, ",")
-        Call sub各項目定義変換処理(strData, 19)
+        Call sub各項目定義変換処理(strData, C_季節)
 
         strData = Split(mXml画面定義.Xml年月日, ",")
-        Call sub各項目定義変換処理(strData, 20)
+        Call sub各項目定義変換処理(strData, C_年月日)
 
         strData = Split(mXml画面定義.Xml年月日２, ",")
-        Call sub各項目定義変換処理(strData, 21)
+        Call sub各項目定義変換処理(strData, C_年月日２)
 
         strData = Split(mXml画面定義.Xml年月日３, ",")
-        Call sub各項目定義変換処理(strData, 22)
+        Call sub各項目定義変換処理(strData, C_年月日３)
 
         strData = Split(mXml画面定義.Xml年月日４, ",")
-        Call sub各項目定義変換処理(strData, 23)
+        Call sub各項目定義変換処理(strData, C_年月日４)
 
         ' These three entries may be missing from older files. A missing element deserialises as
         ' Nothing and is skipped.
         If mXml画面定義.Xml年月日５ = Nothing Then
         Else
             strData = Split(mXml画面定義.Xml年月日５, ",")
-            Call sub各項目定義変換処理(strData, 24)
+            Call sub各項目定義変換処理(strData, C_年月日５)
         End If
 
         If mXml画面定義.Xml店舗１ = Nothing Then
         Else
             strData = Split(mXml画面定義.Xml店舗１, ",")
-            Call sub各項目定義変換処理(strData, 27)
+            Call sub各項目定義変換処理(strData, C_店舗１)
         End If
 
         If mXml画面定義.Xmlテンダー = Nothing Then
         Else
             strData = Split(mXml画面定義.Xmlテンダー, ",")
-            Call sub各項目定義変換処理(strData, 28)
+            Call sub各項目定義変換処理(strData, C_テンダー)
         End If
 
         strData = Split(mXml画面定義.Xmlチェック1, ",")
-        Call subチェックボックス定義変換処理(strData, 1)
+        Call subチェックボックス定義変換処理(strData, C_チェック1)
 
         strData = Split(mXml画面定義.Xmlチェック2, ",")
-        Call subチェックボックス定義変換処理(strData, 2)
+        Call subチェックボックス定義変換処理(strData, C_チェック2)
 
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
-        Call subラジオボックス定義変換処理(strData, 1)
+        Call subラジオボックス定義変換処理(strData, C_ラジオ1)
 
         strData = Split(mXml画面定義.Xmlラジオ2, ",")
-        Call subラジオボックス定義変換処理(strData, 2)
+        Call subラジオボックス定義変換処理(strData, C_ラジオ2)
 
         strData = Split(mXml画面定義.Xmlラジオ3, ",")
-        Call subラジオボックス定義変換処理(strData, 3)
+        Call subラジオボックス定義変換処理(strData, C_ラジオ3)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 1)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 2)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー2)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 3)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー3)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 4)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー4)
 
         gstrPrinterNm = mXml画面定義.Xmlプリンター
 
@@ -1055,7 +1055,7 @@ Partial Public Class mFrmH0544MT
     End Sub
 
     ''' <summary>
-    ''' Fields 13 and 14 are read as text only for item 16, whose range is not numeric. For every
+    ''' Fields 13 and 14 are read as text only for C_品番, whose range is not numeric. For every
     ''' other item, CLng throws when those fields are not numbers.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
@@ -1082,7 +1082,7 @@ Partial Public Class mFrmH0544MT
                 .mintToTxtFlag = 0
             End If
 
-            If intI = 16 Then
+            If intI = C_品番 Then
                 .mstrInitFrom = strData(13)                    '１３００
                 .mstrInitTo = strData(14).Trim                       '１４００
             Else
