@@ -49,8 +49,8 @@ Public Class FrmHACYU_設定
 
 
         ' Fkey runs 0 to 24, but slot 0 is not copied here.
-        For minti As Integer = 1 To 24
-            Fkey(minti) = CntFP.mcntFPintF_FUNC(minti)
+        For Key_Inx As Integer = 1 To 24
+            Fkey(Key_Inx) = CntFP.mcntFPintF_FUNC(Key_Inx)
         Next
 
 

@@ -51,7 +51,7 @@ Module ModH0544MT_Main
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer       '背景色を変える
+    Public gintIni複数起動 As Integer       '背景色を変える
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String
     Public gstrIniCSV_READ_PATHLast As String

@@ -229,7 +229,7 @@ Partial Public Class mFrmH0544MT
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
 
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -1197,7 +1197,7 @@ Partial Public Class mFrmH0544MT
 
     Private Function Fnc消費税価格変更_Go() As Boolean
         Dim Ret As Boolean
-        Dim Iten As Integer
+        Dim intDate As Integer
         Dim Bumon_F As Integer
         Dim Bumon_T As Integer
         Dim TENPO_F As Integer
@@ -1219,7 +1219,7 @@ Partial Public Class mFrmH0544MT
 
             ' Slashes are removed so that text typed as yyyy/MM/dd becomes an eight-digit yyyyMMdd
             ' integer. CInt throws if the box is empty or not numeric.
-            Iten = CInt(Replace(.txt日付From.Text, "/", ""))
+            intDate = CInt(Replace(.txt日付From.Text, "/", ""))
             TENPO_F = CInt(.txt店舗From.Text)
             TENPO_T = CInt(.txt店舗To.Text)
             Bumon_F = CInt(.txt部門From.Text)
@@ -1245,8 +1245,8 @@ Partial Public Class mFrmH0544MT
                 .gintInTenpo_F = TENPO_F
                 .gintInTenpo_T = TENPO_T
                 ' From and To are the same date, so the collector gathers exactly one day.
-                .gintInDate_F = Iten
-                .gintInDate_T = Iten
+                .gintInDate_F = intDate
+                .gintInDate_T = intDate
                 .gintInBumon_F = Bumon_F
                 .gintInBumon_T = Bumon_T
 
